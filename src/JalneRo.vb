@@ -82,10 +82,10 @@ Public Class JalneRo
             sFullExtents = BELLENO.theMapControl.GetDatasetExtent(iDataset)
             ' The first dataset sets the box; each later one can only push its edges outward.
             If iDataset = 0 Then
-                BELLENO.theMapControl.SplitExtent(Extents.xMin, Extents.yMin, oldDz, Extents.xMax, Extents.yMax, oldDz, BELLENO.theMapControl.GetViewExtent)
+                BELLENO.theMapControl.SplitExtent(Extents.xMin, Extents.yMin, oldDz, Extents.xMax, Extents.yMax, oldDz, sFullExtents)
             Else
                 Dim ds_Extents As New ItpsMapControl.Extents
-                BELLENO.theMapControl.SplitExtent(ds_Extents.xMin, ds_Extents.yMin, oldDz, ds_Extents.xMax, ds_Extents.yMax, oldDz, BELLENO.theMapControl.GetViewExtent)
+                BELLENO.theMapControl.SplitExtent(ds_Extents.xMin, ds_Extents.yMin, oldDz, ds_Extents.xMax, ds_Extents.yMax, oldDz, sFullExtents)
                 If ds_Extents.xMin < Extents.xMin Then Extents.xMin = ds_Extents.xMin
                 If ds_Extents.xMax > Extents.xMax Then Extents.xMax = ds_Extents.xMax
 

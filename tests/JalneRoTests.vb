@@ -74,4 +74,12 @@ Public Class JalneRoTests
         Assert.Equal({"Not Implemented"}, map.search("roads", "name", "x", False))
         Assert.Equal("SWD Files|*.swd|All Files|*.*", map.getLayerFilterList())
     End Sub
+
+    <Fact>
+    Public Sub FullExtentsBoxTheDatasetsOrTheirItemsWhenWide()
+        Assert.Equal(Box(0, 0, 5000, 5000), Load(Sample).getFullExtents())
+        Dim wide As String = "overlay a 0 0 150000 100" & vbLf & "item 5 5 10 10" & vbLf &
+            "overlay b 0 0 10 10" & vbLf & "item 20 1 30 40"
+        Assert.Equal(Box(5, 1, 30, 40), Load(wide).getFullExtents())
+    End Sub
 End Class
