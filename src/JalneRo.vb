@@ -74,11 +74,11 @@ Public Class JalneRo
     End Function
 
     Function getFullExtents() As ItpsMapControl.Extents Implements ItpsMapControl.getFullExtents
-        Dim nColumns As Integer = BELLENO.Overlays.Count
+        Dim nDatasets As Integer = BELLENO.Overlays.Count
         Dim sFullExtents As String
         Dim oldDz As Double
         Dim Extents As New ItpsMapControl.Extents
-        For iDataset As Integer = 0 To nColumns - 1
+        For iDataset As Integer = 0 To nDatasets - 1
             sFullExtents = BELLENO.theMapControl.GetDatasetExtent(iDataset)
             ' The first dataset sets the box; each later one can only push its edges outward.
             If iDataset = 0 Then
