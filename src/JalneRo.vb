@@ -142,7 +142,7 @@ Public Class JalneRo
     Property LayerVisibility(ByVal index As Integer) As Boolean Implements ItpsMapControl.layerVisibility
         Get
             ' Any status other than Inactive, including Waiting and Active, counts as visible.
-            Return CBool(BELLENO.Overlays(index).Status <> BellenoSisOverlay.OverlayStatus.Inactive)
+            Return BELLENO.Overlays(index).Status <> BellenoSisOverlay.OverlayStatus.Inactive
         End Get
         Set(ByVal value As Boolean)
             If value = True Then
