@@ -43,7 +43,7 @@ Public Class JalneRo
     'getNumEntities() returns a count of all entities of the given layers within the given window
     '*******************************************************************************************
     Function getNumEntities(ByVal window As ItpsMapControl.Extents, ByVal sLayerlist() As String) As Integer Implements ItpsMapControl.getNumEntities
-            Dim i As Integer = 0
+            Dim nEntities As Integer = 0
             Dim loc As BellenoSisLocus = BELLENO.createRectangleLocus("tmpRectLocus", window.xMin, window.yMin, window.xMax, window.yMax)
             loc.geometryTest = BellenoSisLocus.eGeometryTest.INTEREST
             For Each sLayerName As String In sLayerlist
@@ -56,10 +56,10 @@ Public Class JalneRo
                     Dim lst As BellenoSisNamedList = ovl.applyLocusIntoList(loc)
                     ' Counts are summed per layer, so a name listed twice adds that overlay's
                     ' matches twice.
-                    i = i + lst.size
+                    nEntities = nEntities + lst.size
                 End If
             Next
-            Return i
+            Return nEntities
     End Function
     Function getCurrentExtents() As ItpsMapControl.Extents Implements ItpsMapControl.getCurrentExtents
         Dim ext As String
