@@ -62,8 +62,6 @@ Public Class JalneRo
             Return nEntities
     End Function
     Function getCurrentExtents() As ItpsMapControl.Extents Implements ItpsMapControl.getCurrentExtents
-        Dim ext As String
-        ext = BELLENO.theMapControl.GetDisplayExtent
         Dim e As New ItpsMapControl.Extents
         Dim oldDz As Double
         ' SplitExtent writes both z values into oldDz, which is thrown away; only x and y are

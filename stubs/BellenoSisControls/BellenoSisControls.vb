@@ -72,10 +72,6 @@ Public Class BellenoSisEngine
         Return ExtentString(View)
     End Function
 
-    Public Function GetDisplayExtent() As String
-        Return ExtentString(View)
-    End Function
-
     Public Function GetDatasetExtent(ByVal index As Integer) As String
         Return ExtentString(Overlays(index).Extent)
     End Function
